@@ -227,7 +227,7 @@ Public Class config_interop
     ''' Builds a nested HTML list of named controls and their current values, going down into each
     ''' control's children.
     ''' </summary>
-    Private Shared Function ecrireControles(ByVal controles As Windows.Forms.Control.ControlCollection) As String
+    Friend Shared Function ecrireControles(ByVal controles As Windows.Forms.Control.ControlCollection) As String
 
         Dim texte As String = ""
 

@@ -63,7 +63,7 @@ Partial Public Class cytevik_web
         texte += message & vbNewLine
 
         texte += vbNewLine
-        texte += ecrireControles(controles)
+        texte += config_interop.ecrireControles(controles)
 
         Return texte
 

@@ -60,7 +60,7 @@ Public Class excel_cytevik
     ''' <param name="nom_feuille">le nom de la feuille excel à ramener (ou book dans ADO)</param>
     ''' <param name="des_colonnes_en_parametre">Un tableau de lettres de colonnes à viser pour la feuille couramment traitée. Si nothing ou vide, récupère tout</param>
     ''' <returns>True si opération réussie, false en cas d'échec (écrit automatiquement data_errors dans les erreurs réseau)</returns>
-    Public Function set_feuille(ByVal nom_feuille As String, ByVal des_colonnes_en_parametre() As String, ByVal requete As String) As Boolean
+    Public Function set_feuille(ByVal nom_feuille As String, Optional ByVal des_colonnes_en_parametre() As String = Nothing, Optional ByVal requete As String = "") As Boolean
 
         Try
             Me.feuille = nom_feuille
