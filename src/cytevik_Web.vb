@@ -470,8 +470,8 @@ Namespace Cytevik.Web
         ''' <summary>
         ''' Reflection sets a private flag on the framework's shared settings section, so lenient
         ''' header parsing applies to every HttpWebRequest in the process, not only this one. This
-        ''' runs on every envoieRequete call. If the internal type or field is not found, it throws
-        ''' on the caller's thread before any state is reset.
+        ''' runs on every envoieRequete call. Where the runtime has no such field (Mono), the flag is
+        ''' left as it is.
         ''' </summary>
         Private Sub SetAllowUnsafeHeaderParsing20()
             'Get the assembly that contains the internal class
@@ -486,7 +486,7 @@ Namespace Cytevik.Web
             anInstance = aSettingsType.InvokeMember("Section", BindingFlags.Static Or BindingFlags.GetProperty Or BindingFlags.NonPublic, Nothing, Nothing, args)
             'Locate the private bool field that tells the framework if unsafe header parsing is allowed
             Dim aUseUnsafeHeaderParsing As System.Reflection.FieldInfo = aSettingsType.GetField("useUnsafeHeaderParsing", BindingFlags.NonPublic Or BindingFlags.Instance)
-            aUseUnsafeHeaderParsing.SetValue(anInstance, True)
+            If aUseUnsafeHeaderParsing IsNot Nothing Then aUseUnsafeHeaderParsing.SetValue(anInstance, True)
         End Sub
 
     End Class
