@@ -142,7 +142,7 @@ Public Class Cytevik_Dataset
             clip = Clipboard.GetDataObject()
             If clip.GetDataPresent("Test1.ListeAssemblage") Then
                 Dim liste As ListeAssemblage = CType(clip.GetData("Test1.ListeAssemblage"), ListeAssemblage)
-                MsgBox(liste.No)
+                MsgBox(String.Join(vbCrLf, liste.No))
             End If
         Catch ex As Exception
             config.erreurlog("Cytevik Interop Excel.vb", "ChargerDataset", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")

@@ -2,8 +2,9 @@
 ''' Holds assembly fields as separate string arrays, read back from the clipboard by
 ''' Cytevik_Dataset.ChargerDataset.
 ''' </summary>
+<Serializable()>
 Public Class ListeAssemblage
-    Dim config As New config_interop
+    <NonSerialized()> Dim config As New config_interop
     Public No() As String
     Public Code() As String
     Public Ligne() As String

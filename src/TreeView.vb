@@ -18,6 +18,11 @@ Friend Class TreeView
     Private Sub TreeView_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The window title comes from the translation table for the chosen language.
         Me.Text = Me.texte.get_texte(Me.langue, "arborescence")
+        Me.lbl_accepter.Text = Me.texte.get_texte(Me.langue, "accepter")
+        Me.Label1.Text = Me.texte.get_texte(Me.langue, "annuler")
+        Me.Label2.Text = Me.texte.get_texte(Me.langue, "recherche")
+        Me.Label3.Text = Me.texte.get_texte(Me.langue, "developper")
+        Me.Label4.Text = Me.texte.get_texte(Me.langue, "reduire")
     End Sub
 #End Region
 
@@ -579,6 +584,10 @@ Friend Class TreeView
 
 
     Private Sub valide_selection()
+        ' The Accept picture does what a double-click on the active row does.
+        If Not UltraGrid1.ActiveRow Is Nothing Then
+            UltraGrid1_DoubleClickRow(UltraGrid1, New Infragistics.Win.UltraWinGrid.DoubleClickRowEventArgs(UltraGrid1.ActiveRow))
+        End If
     End Sub
 
     Private Sub PictureBox3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox3.Click
@@ -614,13 +623,13 @@ Friend Class TreeView
                         Next
                     Next
 
+                    ' A header stays visible when its code or its description holds the text.
+                    description.Hidden = True
                     For i As Integer = 0 To description.Cells.Count - 1
                         colonne = CStr(description.Cells.Item(i).Column.Key.ToLower)
                         If colonne = "valeur_retour" OrElse colonne = "description" Then
                             If InStr(CStr(description.Cells.Item(i).Text), recherche, CompareMethod.Text) <> 0 Then
                                 description.Hidden = False
-                            Else
-                                description.Hidden = True
                             End If
                         End If
                     Next

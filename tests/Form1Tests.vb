@@ -92,6 +92,7 @@ Public Class Form1Tests
                        Assert.Equal({"Code", "Nom", "Groupe", "Note"}, cases.Items.Cast(Of String))
                        cases.SetItemChecked(1, False)
                        Assert.True(grille(f).DisplayLayout.Bands(0).Columns("Nom").Hidden)
+                       choix.Close()
                        f.Close()
 
                        Dim f2 As Form1 = ouvrir()

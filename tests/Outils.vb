@@ -20,12 +20,17 @@ Public Module Outils
                 Using minuterie As New Timer With {.Interval = 100}
                     AddHandler minuterie.Tick,
                         Sub()
-                            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                            For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(o) Not o.InvokeRequired).ToList()
                                 If f.GetType().Name = "MessageBoxForm" Then
                                     messages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
                                     f.Close()
                                 ElseIf pendant IsNot Nothing AndAlso f.Visible Then
-                                    pendant(f)
+                                    Try
+                                        pendant(f)
+                                    Catch ex As Exception
+                                        erreur = ex
+                                        f.Close()
+                                    End Try
                                 End If
                             Next
                         End Sub
@@ -33,7 +38,7 @@ Public Module Outils
                     Try
                         action()
                     Catch ex As Exception
-                        erreur = ex
+                        If erreur Is Nothing Then erreur = ex
                     End Try
                 End Using
             End Sub)
