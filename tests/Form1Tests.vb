@@ -2,8 +2,8 @@ Imports Infragistics.Win.UltraWinGrid
 
 Public Class Form1Tests
 
-    Private Function ouvrir(Optional ByVal groupe As String = "", Optional ByVal valeurs() As String = Nothing) As Form1
-        Dim f As New Form1
+    Private Function ouvrir(Optional ByVal f As Form1 = Nothing, Optional ByVal groupe As String = "", Optional ByVal valeurs() As String = Nothing) As Form1
+        If f Is Nothing Then f = New Form1
         f.chemin_fichier = Chemin("classeur.xlsx")
         f.feuille_a_charger = "Liste"
         f.colonne_visible = {"A", "B", "C", "D"}
@@ -45,6 +45,25 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub en_mode_cache_le_double_clic_ecrit_dans_la_cellule_active()
+        SurSTA(Sub()
+                   Dim feuille As New Excel.Worksheet
+                   feuille.Range("C5").Activate()
+                   feuille.Range("C6").Locked = True
+                   Dim f As New Form1 With {.mode_cacher = True, ._excel_worksheet = feuille}
+                   f = ouvrir(f)
+                   Dim g As UltraGrid = grille(f)
+                   For Each rangee As UltraGridRow In {g.Rows(4), g.Rows(0)}
+                       rangee.Selected = True
+                       Appeler(f, "Gi_DoubleClickRow", g, New DoubleClickRowEventArgs(rangee))
+                   Next
+                   Assert.Equal({"C5"}, feuille.Valeurs.Keys)
+                   Assert.Equal("Banane", feuille.Range("C5").Value)
+                   Assert.Equal("C6", feuille.Application.ActiveCell.Name)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub la_recherche_cache_les_lignes_sans_tous_les_mots()
         SurSTA(Sub()
                    Dim f As Form1 = ouvrir()
@@ -67,7 +86,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub le_filtre_de_groupe_garde_les_valeurs_choisies()
         SurSTA(Sub()
-                   Dim f As Form1 = ouvrir("C", {"Fruits", "Legumes"})
+                   Dim f As Form1 = ouvrir(, "C", {"Fruits", "Legumes"})
                    Assert.Equal({"A1", "B2", "C3", "D4"}, visibles(f))
                    Dim combo As ComboBox = Prive(f, "UltraComboEditor2")
                    Assert.Equal({"*", "Fruits", "Legumes"}, combo.Items.Cast(Of Object).Select(Function(i) i.ToString()))

@@ -293,6 +293,7 @@ Namespace Infragistics.Win.UltraWinGrid
                 Dim colonne As New DataGridViewTextBoxColumn With {.HeaderText = If(i < entete.Count, entete(i), ""), .SortMode = DataGridViewColumnSortMode.NotSortable}
                 If i = 0 Then
                     colonne.Width = 20 + 12 * (DisplayLayout.Bands.Count - 1)
+                    colonne.Visible = DisplayLayout.Bands.Count > 1
                 ElseIf i <= visibles.Count Then
                     colonne.Tag = visibles(i - 1)
                     If visibles(i - 1).Width > 0 Then colonne.Width = visibles(i - 1).Width
