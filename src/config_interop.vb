@@ -27,6 +27,15 @@ Public Class config_interop
         End Try
     End Function
     ''' <summary>
+    ''' Where the setting SERVEUR_ERREUR_LOG (an environment variable such as http://127.0.0.1:8089)
+    ''' is set, it takes the place of the log server's scheme and host; path and query stay.
+    ''' </summary>
+    Friend Shared Function adresse_serveur_log(ByVal url As String) As String
+        Dim serveur As String = Environment.GetEnvironmentVariable("SERVEUR_ERREUR_LOG")
+        If String.IsNullOrEmpty(serveur) Then Return url
+        Return serveur.TrimEnd("/"c) & url.Substring(url.IndexOf("/"c, url.IndexOf("://") + 3))
+    End Function
+    ''' <summary>
     ''' Waits at most 10 seconds for the response. On any failure the error is swallowed and Nothing
     ''' is returned.
     ''' </summary>
@@ -139,7 +148,7 @@ Public Class config_interop
 
         Dim machine_id_ret As String = "machine_id=" & machine_id
 
-        Dim host As String = "https://www.errorlog.example/erreurLog/ajouterErreur.php"
+        Dim host As String = adresse_serveur_log("https://www.errorlog.example/erreurLog/ajouterErreur.php")
 
         ' on vas separer la requette get 
         ' 5000 caractere par 5000 car en GET le message ne peut pas etre content 30000 caractere.

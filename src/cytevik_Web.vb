@@ -116,7 +116,7 @@ Partial Public Class cytevik_web
         Dim endroitInsertion As String = "endroit=" + endroit
         Dim leProjet As String = "leProjet=" + Application.ProductName
         Dim uneVersion As String = "laVersion=" + System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString()
-        Dim url_erreur_log As String = "http://www.logserver.example/erreurLog/ajouterErreur.php"
+        Dim url_erreur_log As String = config_interop.adresse_serveur_log("http://www.logserver.example/erreurLog/ajouterErreur.php")
 
         Dim tab_erreur() As String = splitterTexte(texte)
 
@@ -155,7 +155,7 @@ Partial Public Class cytevik_web
 
 #Region "message generique"
     Public Shared Sub envoyerMessageGenerique(ByVal message As String, Optional ByVal couleurFonce As String = "CCD5E1", Optional ByVal couleurPale As String = "F7F7F7")
-        Dim url_erreur_log As String = "http://www.logserver.example/erreurLog/ajouterMessageGenerique.php?"
+        Dim url_erreur_log As String = config_interop.adresse_serveur_log("http://www.logserver.example/erreurLog/ajouterMessageGenerique.php?")
 
         Dim tabMsg() As String = splitterTexte(message)
 
@@ -178,17 +178,17 @@ Partial Public Class cytevik_web
     ''' dropped. Unlike the String overload, chunks go first to last.
     ''' </summary>
     Public Shared Sub envoyerMessageGenerique(ByVal message As String, ByVal couleurFonce As Color, ByVal couleurPale As Color)
-        Dim url_erreur_log As String = "http://www.logserver.example/erreurLog/ajouterMessageGenerique.php?"
+        Dim url_erreur_log As String = config_interop.adresse_serveur_log("http://www.logserver.example/erreurLog/ajouterMessageGenerique.php?")
 
         Dim couleurFonceStr As String
         couleurFonceStr += couleurFonce.R & "-"
         couleurFonceStr += couleurFonce.G & "-"
-        couleurFonceStr += couleurFonce.B
+        couleurFonceStr &= couleurFonce.B
 
         Dim couleurPaleStr As String
         couleurPaleStr += couleurPale.R & "-"
         couleurPaleStr += couleurPale.G & "-"
-        couleurPaleStr += couleurPale.B
+        couleurPaleStr &= couleurPale.B
 
         Dim tabMsg() As String = splitterTexte(message)
 
