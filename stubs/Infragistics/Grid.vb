@@ -494,7 +494,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Function(a, b)
                 Dim aVide As Boolean = a Is Nothing OrElse IsDBNull(a)
                 Dim bVide As Boolean = b Is Nothing OrElse IsDBNull(b)
-                If aVide OrElse bVide Then Return CInt(bVide) - CInt(aVide)
+                If aVide OrElse bVide Then Return CInt(aVide) - CInt(bVide)
                 Return Comparer.Default.Compare(a, b)
             End Function)
     End Class
