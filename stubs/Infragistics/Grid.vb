@@ -160,8 +160,7 @@ Namespace Infragistics.Win.UltraWinGrid
         End Property
 
         Private Sub liste_ListChanged(ByVal sender As Object, ByVal e As ListChangedEventArgs)
-            lignes = Nothing
-            PlanifierRedessin()
+            OublierLignes()
         End Sub
 
         Friend Sub OublierLignes()
