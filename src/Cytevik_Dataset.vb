@@ -86,6 +86,7 @@ Public Class Cytevik_Dataset
                                 dr.Item("Type2") = ds.Tables(0).Rows(j).Item("type2")
                                 dr.Item("Produit2") = ds.Tables(0).Rows(j).Item("Produit2")
                                 dr.Item("description") = ds.Tables(0).Rows(j).Item("description")
+                                dr.Item("Parent") = ds.Tables(0).Rows(j).Item("Parent")
                                 ' Inserting at index 0 moves every existing row down one place, so
                                 ' j and k are advanced to keep pointing at the same rows.
                                 ds.Tables(0).Rows.InsertAt(dr, 0)

@@ -162,7 +162,7 @@ Partial Public Class cytevik_web
         For i As Integer = UBound(tabMsg) To 0 Step -1
 
             Dim url_erreur_log_retour As String = url_erreur_log
-            url_erreur_log_retour += "leMessage=" & tabMsg(i)
+            url_erreur_log_retour += "leMessage=" & HttpUtility.UrlEncode(tabMsg(i))
 
             url_erreur_log_retour += "&couleur1=" & couleurFonce
             url_erreur_log_retour += "&couleur2=" & couleurPale
@@ -195,7 +195,7 @@ Partial Public Class cytevik_web
         For i As Integer = 0 To UBound(tabMsg)
 
             Dim url_erreur_log_retour As String = url_erreur_log
-            url_erreur_log_retour += "leMessage=" & tabMsg(i)
+            url_erreur_log_retour += "leMessage=" & HttpUtility.UrlEncode(tabMsg(i))
 
             url_erreur_log_retour += "&couleur1=" & couleurFonceStr
             url_erreur_log_retour += "&couleur2=" & couleurPaleStr

@@ -10,6 +10,15 @@ Public Class AssemblageTests
         Assert.Equal(New String(,) {{"1", "ASM", "10", "2", "0", "5", "Assemblage", "2-1", ""},
                                     {"2", "VIS", "10", "1", "0", "7", "Vis", "1-2", ""},
                                     {"3", "ECROU", "20", "1", "1", "9", "Ecrou", "1-3", ""}}, tableau)
+
+        ' A line whose No equals its Produit2 is copied at the top with its original's parent.
+        d = New Cytevik_Dataset
+        d.AddRow("1", "A", "4", "3", "0", "1", "a")
+        d.AddRow("2", "B", "4", "1", "0", "16", "b")
+        Assert.Empty(SurSTA(Sub() tableau = d.traiterDonnee()))
+        Assert.Equal(New String(,) {{"1", "A", "4", "3", "0", "1", "a", "3-1", ""},
+                                    {"1", "A", "4", "3", "0", "1", "a", "3-1-1", "1"},
+                                    {"2", "B", "4", "1", "0", "16", "b", "1-2", ""}}, tableau)
     End Sub
 
     <Fact>

@@ -44,10 +44,13 @@ Public Class LogTests
     End Sub
 
     <Fact>
-    Public Sub le_message_generique_envoie_les_couleurs_en_RGB()
-        cytevik_web.envoyerMessageGenerique("bonjour", Color.FromArgb(204, 213, 225), Color.FromArgb(247, 247, 247))
-        Dim champs As Specialized.NameValueCollection = serveur.Attendre(2)(0).Value
-        Assert.Equal({"bonjour", "204-213-225", "247-247-247"}, {champs("leMessage"), champs("couleur1"), champs("couleur2")})
+    Public Sub le_message_generique_arrive_entier_avec_ses_couleurs()
+        Dim message As String = "Remise 10% & 5 € + taxe #2"
+        cytevik_web.envoyerMessageGenerique(message, Color.FromArgb(204, 213, 225), Color.FromArgb(247, 247, 247))
+        cytevik_web.envoyerMessageGenerique(message)
+        Dim recues = serveur.Attendre(3)
+        Assert.Equal({message, "204-213-225", "247-247-247"}, {recues(0).Value("leMessage"), recues(0).Value("couleur1"), recues(0).Value("couleur2")})
+        Assert.Equal({message, "CCD5E1", "F7F7F7"}, {recues(2).Value("leMessage"), recues(2).Value("couleur1"), recues(2).Value("couleur2")})
     End Sub
 
     <Fact>

@@ -109,8 +109,9 @@ Namespace Infragistics.Win.UltraWinGrid
         Public Property UseOsThemes As DefaultableBoolean
 
         ''' <summary>
-        ''' A DataSet stands for its first table and a table for its DefaultView, so the view's Sort
-        ''' and RowFilter hold. Setting it rebuilds the bands and raises InitializeLayout.
+        ''' A DataSet stands for its first table (an empty one when it has none) and a table for its
+        ''' DefaultView, so the view's Sort and RowFilter hold. Setting it rebuilds the bands and raises
+        ''' InitializeLayout.
         ''' </summary>
         Public Property DataSource As Object
             Get
@@ -119,7 +120,7 @@ Namespace Infragistics.Win.UltraWinGrid
             Set(ByVal valeur As Object)
                 If TypeOf liste Is IBindingList Then RemoveHandler DirectCast(liste, IBindingList).ListChanged, AddressOf liste_ListChanged
                 _dataSource = valeur
-                If TypeOf valeur Is DataSet Then valeur = DirectCast(valeur, DataSet).Tables(0)
+                If TypeOf valeur Is DataSet Then valeur = If(DirectCast(valeur, DataSet).Tables.Count > 0, DirectCast(valeur, DataSet).Tables(0), New DataTable)
                 If TypeOf valeur Is DataTable Then valeur = DirectCast(valeur, DataTable).DefaultView
                 liste = ListBindingHelper.GetList(valeur)
                 If TypeOf liste Is IBindingList Then AddHandler DirectCast(liste, IBindingList).ListChanged, AddressOf liste_ListChanged
