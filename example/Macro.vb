@@ -77,6 +77,7 @@ Module Macro
             Next
             Console.WriteLine("ActiveCell = " & feuille.Application.ActiveCell.Name)
         End If
+        f.Dispose()
     End Sub
 
     ''' <summary>
