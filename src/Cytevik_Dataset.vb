@@ -66,18 +66,18 @@ Public Class Cytevik_Dataset
             Next
 
             Dim j, k, l As Integer
-            ' Taken once, before any insertion, so this pass covers only the original index range.
+            ' Taken once, before any insertion, so the passes cover only the original rows; the
+            ' copies are added after them.
             l = ds.Tables(0).Rows.Count - 1
             Dim dr As DataRow
-            ' Levels run from 5 down to 1. Copies inserted below keep Type1 = i, so a later, lower
-            ' i never matches them.
+            ' Levels run from 5 down to 1.
             For i = 5 To 1 Step -1
                 For j = 0 To l
                     If ds.Tables(0).Rows(j).Item("type1") = i Then
                         For k = 0 To l
-                            ' The test depends only on row j. Enfant is set below, so a line
-                            ' matches at most once.
-                            If ds.Tables(0).Rows(j).Item("no") = ds.Tables(0).Rows(j).Item("produit2") And IsDBNull(ds.Tables(0).Rows(j).Item("enfant")) Then
+                            ' Row k is the parent of row j when its Produit2 is j's No. Enfant is
+                            ' set below, so a line takes only its first parent.
+                            If ds.Tables(0).Rows(j).Item("no") = ds.Tables(0).Rows(k).Item("produit2") And IsDBNull(ds.Tables(0).Rows(j).Item("enfant")) Then
                                 dr = ds.Tables(0).NewRow
                                 dr.Item("no") = ds.Tables(0).Rows(j).Item("no")
                                 dr.Item("Code") = ds.Tables(0).Rows(j).Item("code")
@@ -87,11 +87,9 @@ Public Class Cytevik_Dataset
                                 dr.Item("Produit2") = ds.Tables(0).Rows(j).Item("Produit2")
                                 dr.Item("description") = ds.Tables(0).Rows(j).Item("description")
                                 dr.Item("Parent") = ds.Tables(0).Rows(j).Item("Parent")
-                                ' Inserting at index 0 moves every existing row down one place, so
-                                ' j and k are advanced to keep pointing at the same rows.
-                                ds.Tables(0).Rows.InsertAt(dr, 0)
-                                j = j + 1
-                                k = k + 1
+                                ' The copy goes after the original rows, so j and k keep pointing
+                                ' at the same rows.
+                                ds.Tables(0).Rows.Add(dr)
                                 ds.Tables(0).Rows(j).Item("Parent") = ds.Tables(0).Rows(k).Item("Parent") & "-" & ds.Tables(0).Rows(k).Item("No")
 
                                 ds.Tables(0).Rows(j).Item("enfant") = 1
@@ -109,20 +107,20 @@ Public Class Cytevik_Dataset
             ' a zero-row array.
             Dim tableau(DV.Table.Rows.Count - 1, 8) As String
             For i = 0 To DV.Table.Rows.Count - 1
-                tableau(i, 0) = DV.Table.Rows(i).Item("no")
-                tableau(i, 1) = DV.Table.Rows(i).Item("code")
-                tableau(i, 2) = DV.Table.Rows(i).Item("produit1")
-                tableau(i, 3) = DV.Table.Rows(i).Item("Type1")
-                tableau(i, 4) = DV.Table.Rows(i).Item("Type2")
-                tableau(i, 5) = DV.Table.Rows(i).Item("Produit2")
-                tableau(i, 6) = DV.Table.Rows(i).Item("description")
-                tableau(i, 7) = DV.Table.Rows(i).Item("Parent")
+                tableau(i, 0) = DV(i).Item("no")
+                tableau(i, 1) = DV(i).Item("code")
+                tableau(i, 2) = DV(i).Item("produit1")
+                tableau(i, 3) = DV(i).Item("Type1")
+                tableau(i, 4) = DV(i).Item("Type2")
+                tableau(i, 5) = DV(i).Item("Produit2")
+                tableau(i, 6) = DV(i).Item("description")
+                tableau(i, 7) = DV(i).Item("Parent")
 
                 ' A null Enfant is written as an empty string.
-                If IsDBNull(DV.Table.Rows(i).Item("enfant")) Then
+                If IsDBNull(DV(i).Item("enfant")) Then
                     tableau(i, 8) = ""
                 Else
-                    tableau(i, 8) = DV.Table.Rows(i).Item("enfant")
+                    tableau(i, 8) = DV(i).Item("enfant")
                 End If
             Next
 

@@ -383,13 +383,14 @@ Public Class Form1
                                         End If
 
                                     Next
-                                    vList.Sort()
+                                    ' Compared as text, since a column may mix text, numbers and nulls.
+                                    vList.Sort(Comparer(Of Object).Create(Function(a, b) String.Compare(a & "", b & "")))
 
                                     ' la routine pour blader dans le grid 
 
                                     ' on va d'abord filler le tableau 
                                     For j As Integer = 0 To vList.Count - 1
-                                        Me.UltraComboEditor2.Items.Add(vList(j), CStr(vList(j)))
+                                        Me.UltraComboEditor2.Items.Add(vList(j), vList(j) & "")
                                     Next
 
 
@@ -595,16 +596,13 @@ Public Class Form1
             'pour chaque colonne dans laquelle on doit chercher
             For x As Integer = 0 To UBound(colonnes_a_rechercher)
                 trouve = True
+                ' Plain columns are tested on the raw Value; ValueList columns on the displayed
+                ' Text, with the result cached by raw Value.
                 'si la colonne contient la valeur DBnull passee en parametre, alors
                 'on ne rend pas la ligne visible
                 If ligne.Cells(colonnes_a_rechercher(x)).Value Is valeurDbNull Then
                     trouve = False
-                    Exit For
-                End If
-
-                ' Plain columns are tested on the raw Value; ValueList columns on the displayed
-                ' Text, with the result cached by raw Value.
-                If IsNothing(ligne.Cells(colonnes_a_rechercher(x)).Column.ValueList) Then
+                ElseIf IsNothing(ligne.Cells(colonnes_a_rechercher(x)).Column.ValueList) Then
                     'check si la colonne contient le ou les mot/mots cle qu'on cherche
                     For i As Integer = 0 To UBound(motsCle)
                         If InStr(ligne.Cells(colonnes_a_rechercher(x)).Value, motsCle(i), CompareMethod.Text) = 0 Then
@@ -835,7 +833,7 @@ skip:
 
             If mode_cacher_seulement Then
                 ' code qui gere la cellule active effet desire 
-                If Not (IsDBNull(Gi.Selected.Rows(0).Cells(numeroColonneRetour).Value)) AndAlso Gi.Selected.Rows(0).Cells(numeroColonneRetour).Value <> "" Then
+                If Not (IsDBNull(Gi.Selected.Rows(0).Cells(numeroColonneRetour).Value)) AndAlso CStr(Gi.Selected.Rows(0).Cells(numeroColonneRetour).Value) <> "" Then
 
                     ' On a locked cell nothing is written and the active cell does not move.
                     If Not excel_worksheet.Application.ActiveCell.Locked Then

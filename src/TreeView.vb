@@ -131,7 +131,7 @@ Friend Class TreeView
                     For Each row3 In row2.ChildBands(0).Rows
                         ' Rows marked "oui" are components. They are shaded here, and the
                         ' double-click handler refuses them.
-                        If row3.Cells.Item("est_composante").Value = "oui" Then
+                        If Me.ds_Arborescence.Tables(2).Columns.Contains("est_composante") AndAlso row3.Cells.Item("est_composante").Value & "" = "oui" Then
                             row3.Appearance.BackColor = Color.LightGray
                         End If
                     Next
@@ -141,6 +141,7 @@ Friend Class TreeView
             For Each band As Infragistics.Win.UltraWinGrid.UltraGridBand In UltraGrid1.DisplayLayout.Bands
                 cacherColonnesInutiles2(band)
             Next
+            construire_arbre = True
 
         Catch ex As Exception
             cytevik_web.erreurlog("TreeView", "construire_arbre", ex.ToString,)
@@ -239,7 +240,7 @@ Friend Class TreeView
             'selon la première colonne
             For k = .Rows.Count - 1 To 0 Step -1
                 'si la première colonne de la ligne est vide
-                If .Rows(k)(0) = "" Then
+                If IsDBNull(.Rows(k)(0)) OrElse .Rows(k)(0) = "" Then
                     .Rows(k).Delete()
                 Else
                     Exit For
@@ -295,12 +296,12 @@ Friend Class TreeView
             For k = .Rows.Count - 1 To 1 Step -1
                 'si la quatrième colonne de la ligne est vide
                 If Not IsDBNull(.Rows(k).Item(3)) Then
-                    ' Or evaluates both sides, so column 2 is split even on rows dropped for an
-                    ' empty column 3. Column 2 must hold a "-" followed by a number: "AB-25" gives
-                    ' 25 and the row is removed, while "AB-07" gives 7 and the row stays. A value
-                    ' without "-", or a null, throws and stops the whole build.
+                    ' Column 2 is split only on rows with a code in column 3. It must hold a "-"
+                    ' followed by a number: "AB-25" gives 25 and the row is removed, while "AB-07"
+                    ' gives 7 and the row stays. A value without "-", or a null, throws and stops
+                    ' the whole build.
                     If .Rows(k).Item(3) = "" _
-                    Or CInt(Split(CStr(.Rows(k).Item(2)), "-")(1)) > 20 Then
+                    OrElse CInt(Split(CStr(.Rows(k).Item(2)), "-")(1)) > 20 Then
 
                         .Rows(k).Delete()
                     End If
@@ -692,7 +693,8 @@ Friend Class TreeView
             ' the form closes. Band 0 rows do nothing.
             If UltraGrid1.ActiveRow.Band Is UltraGrid1.DisplayLayout.Bands(1) _
             OrElse (UltraGrid1.ActiveRow.Band Is UltraGrid1.DisplayLayout.Bands(2) _
-                    AndAlso UltraGrid1.ActiveRow.Cells.Item("est_composante").Value = "non") Then
+                    AndAlso Me.ds_Arborescence.Tables(2).Columns.Contains("est_composante") _
+                    AndAlso UltraGrid1.ActiveRow.Cells.Item("est_composante").Value & "" = "non") Then
                 'il a cliquer su une description ou sur la feuille detail_recette
                 Me._valeur_retour = UltraGrid1.ActiveRow.Cells.Item("valeur_retour").Value
                 Me.Close()

@@ -43,9 +43,9 @@ Public Class config_interop
         Try
             Dim objPHPRequete As HttpWebRequest = WebRequest.Create(url)
             objPHPRequete.Timeout = 10000
-            Dim objPHPResponse As HttpWebResponse = objPHPRequete.GetResponse()
-            Dim objRequeteStream As New StreamReader(objPHPResponse.GetResponseStream)
-            Return objRequeteStream.ReadToEnd
+            Using objPHPResponse As HttpWebResponse = objPHPRequete.GetResponse(), objRequeteStream As New StreamReader(objPHPResponse.GetResponseStream)
+                Return objRequeteStream.ReadToEnd
+            End Using
         Catch ex As Exception
         End Try
     End Function
@@ -90,8 +90,7 @@ Public Class config_interop
                 endroit, _
                 message, _
                 controles, _
-                Afficher_Message_erreur, _
-                enleverLesLayouts)
+                Afficher_Message_erreur)
     End Sub
 
     ''' <summary>
@@ -139,9 +138,9 @@ Public Class config_interop
         'Boucle de copie des erreur pour etre ecrit
         'en requette GET vers le serveur
         Dim laMachine As String = "laMachine=" & System.Environment.MachineName
-        Dim leUser As String = "leUser=" & utilisateur & " (" & System.Environment.UserName & ")"
-        Dim leFormulaire As String = "leFormulaire=" & formulaire
-        Dim endroit_ret As String = "endroit=" & endroit
+        Dim leUser As String = "leUser=" & System.Web.HttpUtility.UrlEncode(utilisateur & " (" & System.Environment.UserName & ")")
+        Dim leFormulaire As String = "leFormulaire=" & System.Web.HttpUtility.UrlEncode(formulaire)
+        Dim endroit_ret As String = "endroit=" & System.Web.HttpUtility.UrlEncode(endroit)
 
         Dim leProjet As String = "leProjet=" & System.Windows.Forms.Application.ProductName
         Dim laVersion As String = "laVersion=" & System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString

@@ -35,7 +35,7 @@ Partial Public Class cytevik_web
             Dim request As HttpWebRequest = WebRequest.Create(url)
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
-            request.ContentLength = data.Length
+            request.ContentLength = Encoding.UTF8.GetByteCount(data)
             Dim stream As New StreamWriter(request.GetRequestStream)
             stream.Write(data)
             stream.Close()
@@ -111,9 +111,9 @@ Partial Public Class cytevik_web
         ecrireLogErreur(texte)
 
         Dim laMachine As String = "laMachine=" + Environment.MachineName()
-        Dim leUser As String = "leUser=" + utilisateur + " (" + Environment.UserName() + ")"
-        Dim leFormulaire As String = "leFormulaire=" + formulaire
-        Dim endroitInsertion As String = "endroit=" + endroit
+        Dim leUser As String = "leUser=" + HttpUtility.UrlEncode(utilisateur + " (" + Environment.UserName() + ")")
+        Dim leFormulaire As String = "leFormulaire=" + HttpUtility.UrlEncode(formulaire)
+        Dim endroitInsertion As String = "endroit=" + HttpUtility.UrlEncode(endroit)
         Dim leProjet As String = "leProjet=" + Application.ProductName
         Dim uneVersion As String = "laVersion=" + System.Reflection.Assembly.GetExecutingAssembly.GetName.Version.ToString()
         Dim url_erreur_log As String = config_interop.adresse_serveur_log("http://www.logserver.example/erreurLog/ajouterErreur.php")
@@ -288,8 +288,9 @@ Namespace Cytevik.Web
 
             SetAllowUnsafeHeaderParsing20()
 
-            ' The result is reset before the thread starts, so a poller does not read the previous
-            ' request's outcome as the new one.
+            ' The previous request's thread is awaited and the result reset before the new thread
+            ' starts, so a poller does not read the previous request's outcome as the new one.
+            If threatHttpRequest IsNot Nothing Then threatHttpRequest.Join()
             requestReponse = ""
             erreurString = ""
             requestErreur = False
@@ -395,7 +396,7 @@ Namespace Cytevik.Web
                 If IsNothing(data) Then
                     data = ""
                 End If
-                request.ContentLength = data.Length
+                request.ContentLength = Encoding.UTF8.GetByteCount(data)
 
                 requestStream = New StreamWriter(request.GetRequestStream)
                 requestStream.Write(data)
@@ -419,8 +420,8 @@ Namespace Cytevik.Web
             Catch ex As Exception
 
                 Try
-                    responseStream.Close()
                     requestStream.Close()
+                    responseStream.Close()
                     responseStream.Dispose()
                     requestStream.Dispose()
                 Catch

@@ -278,7 +278,7 @@ Public Class excel_cytevik
                                         ecr_remplace = ecr & "_" & cpt4
                                         cpt4 = cpt4 + 1
                                         'revire dans la boucle de sécurité
-                                        cpt5 = 0
+                                        cpt5 = -1
                                     End If
                                 End If
                             End If

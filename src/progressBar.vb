@@ -38,7 +38,7 @@ Public Class progressBar
         Me.pb.Maximum = valeur_max
         Me.Text = titre
         ' This uses the bounds set before Show; the properties are read only at Load.
-        Me.Label1.Text = CInt((Me.pb.Value / Me.pb.Maximum) * 100) & " %"
+        Me.Label1.Text = CInt(((Me.pb.Value - Me.pb.Minimum) / (Me.pb.Maximum - Me.pb.Minimum)) * 100) & " %"
 
     End Sub
 
@@ -50,7 +50,7 @@ Public Class progressBar
 
         Me.pb.Value += 1
 
-        Me.Label1.Text = CInt((Me.pb.Value / Me.pb.Maximum) * 100) & " %"
+        Me.Label1.Text = CInt(((Me.pb.Value - Me.pb.Minimum) / (Me.pb.Maximum - Me.pb.Minimum)) * 100) & " %"
 
         If Me.pb.Value = Me.pb.Maximum Then
             Me.Visible = False

@@ -2,9 +2,12 @@ Imports Infragistics.Win.UltraWinGrid
 
 Public Class ArbreTests
 
-    Private Function arbre() As cytevik_treeview
+    ''' <summary>
+    ''' The sheet Entetes ends with a row that holds only a note, outside the header columns.
+    ''' </summary>
+    Private Function arbre(ByVal composantes As String) As cytevik_treeview
         Dim t As New cytevik_treeview With {.path_excel = Chemin("classeur.xlsx"), .nom_feuille_entete_recette = "Entetes",
-                                            .nom_feuille_details_recette = "Details", .nom_feuille_composantes = "Composantes",
+                                            .nom_feuille_details_recette = "Details", .nom_feuille_composantes = composantes,
                                             .size_fenetre_largeur = 640, .size_fenetre_hauteur = 420}
         t.ajouter_Niveau_arborescence(1, "Produits finis")
         t.ajouter_Niveau_arborescence(2, "Semi-finis")
@@ -14,12 +17,12 @@ Public Class ArbreTests
     ''' <summary>
     ''' Shows the tree and runs agir once on the open form with its grid.
     ''' </summary>
-    Private Function afficher(ByVal agir As Action(Of Form, UltraGrid), Optional ByRef valeur As String = Nothing) As List(Of String)
+    Private Function afficher(ByVal agir As Action(Of Form, UltraGrid), Optional ByRef valeur As String = Nothing, Optional ByVal composantes As String = "Composantes") As List(Of String)
         Dim fait As Boolean = False
         Dim resultat As String = Nothing
         Dim messages As List(Of String) = SurSTA(
                       Sub()
-                          Dim t As cytevik_treeview = arbre()
+                          Dim t As cytevik_treeview = arbre(composantes)
                           t.afficher_Interface()
                           resultat = t.valeur_retour
                       End Sub,
@@ -95,6 +98,19 @@ Public Class ArbreTests
                         doubleClic(f, g, g.Rows(0).ChildBands(0).Rows(1))
                     End Sub, valeur)
         Assert.Equal("REC-TARTE", valeur)
+    End Sub
+
+    <Fact>
+    Public Sub sans_feuille_de_composantes_l_arbre_se_construit_quand_meme()
+        Dim messages As List(Of String) = afficher(
+            Sub(f, g)
+                Assert.True(g.DisplayLayout.Bands(2).Columns("0").Hidden)
+                Dim pain As UltraGridRow = g.Rows(0).ChildBands(0).Rows(0)
+                Assert.Equal({"EAU", "FARINE"}, codes(pain.ChildBands(0).Rows))
+                doubleClic(f, g, pain.ChildBands(0).Rows(0))
+                Assert.True(f.Visible)
+            End Sub, , "Absente")
+        Assert.Equal(2, messages.Count)
     End Sub
 
 End Class

@@ -11,14 +11,18 @@ Public Class AssemblageTests
                                     {"2", "VIS", "10", "1", "0", "7", "Vis", "1-2", ""},
                                     {"3", "ECROU", "20", "1", "1", "9", "Ecrou", "1-3", ""}}, tableau)
 
-        ' A line whose No equals its Produit2 is copied at the top with its original's parent.
+        ' A line whose No is another line's Produit2 takes that line's parent and No, the last
+        ' line too, and keeps a copy with its own parent; the lines come out by Produit2.
         d = New Cytevik_Dataset
-        d.AddRow("1", "A", "4", "3", "0", "1", "a")
-        d.AddRow("2", "B", "4", "1", "0", "16", "b")
+        d.AddRow("1", "ASM", "10", "2", "0", "5", "Assemblage")
+        d.AddRow("5", "SOUS", "10", "1", "0", "7", "Sous-assemblage")
+        d.AddRow("7", "VIS", "20", "1", "0", "3", "Vis")
         Assert.Empty(SurSTA(Sub() tableau = d.traiterDonnee()))
-        Assert.Equal(New String(,) {{"1", "A", "4", "3", "0", "1", "a", "3-1", ""},
-                                    {"1", "A", "4", "3", "0", "1", "a", "3-1-1", "1"},
-                                    {"2", "B", "4", "1", "0", "16", "b", "1-2", ""}}, tableau)
+        Assert.Equal(New String(,) {{"7", "VIS", "20", "1", "0", "3", "Vis", "2-1-1-5", "1"},
+                                    {"7", "VIS", "20", "1", "0", "3", "Vis", "1-7", ""},
+                                    {"1", "ASM", "10", "2", "0", "5", "Assemblage", "2-1", ""},
+                                    {"5", "SOUS", "10", "1", "0", "7", "Sous-assemblage", "2-1-1", "1"},
+                                    {"5", "SOUS", "10", "1", "0", "7", "Sous-assemblage", "1-5", ""}}, tableau)
     End Sub
 
     <Fact>

@@ -74,6 +74,8 @@ Public Class Form1Tests
                    End While
                    Assert.Equal({"A1", "D4"}, visibles(f))
                    Assert.Equal({"A1"}, chercher(f, "pomme ROUGE"))
+                   ' A null cell does not end the search of the row's other columns.
+                   Prive(f, "ds").Tables(0).Rows(0)("Nom") = DBNull.Value
                    Assert.Equal({"A1", "C3"}, chercher(f, "fruits"))
                    Prive(f, "cmb_colonneRecherche").Value = "Nom"
                    Assert.Empty(chercher(f, "fruits"))

@@ -62,6 +62,9 @@ Public Class LogTests
             Assert.False(requete.erreur)
             Assert.Equal("recu a=1&b=deux", requete.reponse)
         Next
+        requete.envoieRequete(serveur.Adresse & "/page", "b=é", Cytevik.Web.Request.requestMethode.PostRequest)
+        attendre(Function() requete.terminee)
+        Assert.Equal("recu b=é", requete.reponse)
         requete.envoieRequete("http://127.0.0.1:" & ServeurTest.PortLibre() & "/page", "a=1", Cytevik.Web.Request.requestMethode.GetResquest)
         attendre(Function() requete.terminee)
         Assert.True(requete.erreur)
@@ -70,10 +73,17 @@ Public Class LogTests
 
     <Fact>
     Public Sub Post_request_rend_la_reponse_ou_le_message_d_erreur()
-        Assert.Equal("recu x=1", cytevik_web.Post_request(serveur.Adresse & "/p", "x=1"))
+        Assert.Equal("recu x=é", cytevik_web.Post_request(serveur.Adresse & "/p", "x=é"))
         Dim echec As String = cytevik_web.Post_request("http://127.0.0.1:" & ServeurTest.PortLibre() & "/p", "x=1")
         Assert.NotEmpty(echec)
         Assert.DoesNotContain("recu", echec)
+    End Sub
+
+    <Fact>
+    Public Sub Get_request_rend_la_reponse_a_chaque_appel()
+        For i As Integer = 1 To 3
+            Assert.Equal("recu n=" & i, config_interop.Get_request(serveur.Adresse & "/g?n=" & i))
+        Next
     End Sub
 
     <Fact>

@@ -34,6 +34,7 @@ Public Class ServeurTest
         If contexte.Request.HasEntityBody Then texte = New IO.StreamReader(contexte.Request.InputStream).ReadToEnd()
         Requetes.Enqueue(New KeyValuePair(Of String, Specialized.NameValueCollection)(contexte.Request.Url.AbsolutePath, Web.HttpUtility.ParseQueryString(texte)))
         Dim reponse() As Byte = Text.Encoding.UTF8.GetBytes("recu " & texte)
+        contexte.Response.ContentLength64 = reponse.Length
         contexte.Response.OutputStream.Write(reponse, 0, reponse.Length)
         contexte.Response.Close()
     End Sub
