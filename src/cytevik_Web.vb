@@ -282,7 +282,7 @@ Namespace Cytevik.Web
 
         Private erreurString As String = ""
 
-        Private threatHttpRequest As System.Threading.Thread
+        Private threadHttpRequest As System.Threading.Thread
 
         Public Sub envoieRequete(ByVal url As String, ByVal data As String, ByVal methode As requestMethode)
 
@@ -290,7 +290,7 @@ Namespace Cytevik.Web
 
             ' The previous request's thread is awaited and the result reset before the new thread
             ' starts, so a poller does not read the previous request's outcome as the new one.
-            If threatHttpRequest IsNot Nothing Then threatHttpRequest.Join()
+            If threadHttpRequest IsNot Nothing Then threadHttpRequest.Join()
             requestReponse = ""
             erreurString = ""
             requestErreur = False
@@ -303,9 +303,9 @@ Namespace Cytevik.Web
 
             ' This is a foreground thread, so the process does not exit until the request ends or
             ' times out.
-            threatHttpRequest = New System.Threading.Thread(threadStart)
-            threatHttpRequest.Priority = System.Threading.ThreadPriority.Highest
-            threatHttpRequest.Start()
+            threadHttpRequest = New System.Threading.Thread(threadStart)
+            threadHttpRequest.Priority = System.Threading.ThreadPriority.Highest
+            threadHttpRequest.Start()
 
         End Sub
 
@@ -327,7 +327,7 @@ Namespace Cytevik.Web
         Private Sub killThread()
 
             Try
-                threatHttpRequest.Abort()
+                threadHttpRequest.Abort()
             Catch
             End Try
 
