@@ -3,7 +3,7 @@ Imports System.Globalization
 
 Public Class excel_cytevik
 
-    Dim chaine_ODBC As String
+    Dim chaine_connexion As String
     Dim retour As String
     Dim feuille As String
     Dim excelConnexion As OleDbConnection
@@ -23,7 +23,7 @@ Public Class excel_cytevik
 
 
     ''' <summary>
-    ''' Créer une instance de cytevik_excel avec le fichier passé en paramètre
+    ''' Créer une instance de excel_cytevik avec le fichier passé en paramètre
     ''' </summary>
     ''' <param name="chemin_fichier">Le fichier excel à traiter</param>
     Public Sub New(ByVal chemin_fichier As String)
@@ -31,8 +31,8 @@ Public Class excel_cytevik
         Try
             connexion = False
             'génération d'une instance (in memory) permettant de lire le fichier excel
-            Me.chaine_ODBC = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & chemin_fichier & ";Extended Properties=""Excel 8.0;HDR=NO;IMEX=1"""
-            Me.excelConnexion = New OleDbConnection(Me.chaine_ODBC)
+            Me.chaine_connexion = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & chemin_fichier & ";Extended Properties=""Excel 8.0;HDR=NO;IMEX=1"""
+            Me.excelConnexion = New OleDbConnection(Me.chaine_connexion)
             Me.excelConnexion.Open()
             connexion = True
 
