@@ -184,8 +184,6 @@ Public Class Form1
         End Set
     End Property
 
-    ' gere les config interop 
-    Private config As New config_interop
     Private mode_cacher_seulement As Boolean = False
 
     Private excel_worksheet As Object
@@ -338,11 +336,8 @@ Public Class Form1
                                 If colonne_aff_groupe <> "" Then
                                     Dim chaineWhere$ = ""
                                     Dim i As Integer
-                                    Dim groupe As Boolean
-                                    Dim bActiverChangementExterieur As Boolean = False
 
                                     colonneEnCours_groupe = Me.get_colonne_position(colonne_aff_groupe, maColonne)
-                                    groupe = True
                                     ' pour afficher les données pour le combo il nous faut remplir le combo avec la liste des choix qui vont être donnée 
                                     ' aux utilisateurs 
                                     ' si vous spécifier la clause where ne mettez pas where par contre juste le critere sinon sa plante bon 

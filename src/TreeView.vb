@@ -193,8 +193,6 @@ Friend Class TreeView
         Dim no_feuille As Integer = 1
         Dim i, j, k As Integer
 
-        Dim t1 As Long = System.Environment.TickCount
-
         'on changer de feuille
         k_exc = New excel_cytevik(_path_fichier_excel)
         k_exc.vider_feuille()
@@ -318,7 +316,6 @@ Friend Class TreeView
 
     Private Sub get_data_composantes()
         Dim no_feuille As Integer = 3
-        Dim i, j, k As Integer
 
         'ouvrir un nouveau dataset
         k_exc.vider_feuille()
