@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 ''' Tables(0), so it must remain the only table.
 ''' </summary>
 Public Class Cytevik_Dataset
-    Dim config As New config_interop
     Dim ds As New DataSet
 
     Public Sub New()
@@ -24,7 +23,7 @@ Public Class Cytevik_Dataset
             ds.Tables("Excel").Columns.Add("Parent", GetType(String)).AllowDBNull = True
             ds.Tables("Excel").Columns.Add("Enfant", GetType(Integer)).AllowDBNull = True
         Catch ex As Exception
-            config.erreurlog("Cytevik Interop Dll Cytevik_Dataset", "sub new", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
+            config_interop.erreurlog("Cytevik Interop Dll Cytevik_Dataset", "sub new", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
         End Try
     End Sub
 
@@ -46,7 +45,7 @@ Public Class Cytevik_Dataset
             ds.Tables(0).Rows.Add(dr)
             AddRow = True
         Catch ex As Exception
-            config.erreurlog("Cytevik Interop Excel.vb", "AddRow", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
+            config_interop.erreurlog("Cytevik Interop Excel.vb", "AddRow", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
         End Try
     End Function
 
@@ -128,7 +127,7 @@ Public Class Cytevik_Dataset
 
         Catch ex As Exception
             ' After logging, the function returns Nothing rather than an array.
-            config.erreurlog("Cytevik Interop Excel.vb", "traiterDonnee", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
+            config_interop.erreurlog("Cytevik Interop Excel.vb", "traiterDonnee", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
         End Try
 
     End Function
@@ -144,7 +143,7 @@ Public Class Cytevik_Dataset
                 MsgBox(String.Join(vbCrLf, liste.No))
             End If
         Catch ex As Exception
-            config.erreurlog("Cytevik Interop Excel.vb", "ChargerDataset", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
+            config_interop.erreurlog("Cytevik Interop Excel.vb", "ChargerDataset", ex.ToString(), Nothing, True, True, "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
         End Try
     End Sub
 

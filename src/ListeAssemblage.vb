@@ -4,7 +4,6 @@
 ''' </summary>
 <Serializable()>
 Public Class ListeAssemblage
-    <NonSerialized()> Dim config As New config_interop
     Public No() As String
     Public Code() As String
     Public Ligne() As String
@@ -38,7 +37,7 @@ Public Class ListeAssemblage
             Me.Description = Description
             Me.Parent = Parent
         Catch ex As Exception
-            config.erreurlog("Cytevik Interop DLL Liste Assemblage", "Sub New", ex.ToString(), Nothing, True, "non spécifié!", "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
+            config_interop.erreurlog("Cytevik Interop DLL Liste Assemblage", "Sub New", ex.ToString(), Nothing, True, "non spécifié!", "Une erreur réseau s'est produite !", Nothing, "Une erreur inattendue s'est produite !", "", False, 0, "")
         End Try
     End Sub
 
