@@ -474,7 +474,7 @@ Public Class Form1
             End If
         Next
         ' remplir_Choix_Donnee takes column 0 as the value and column 1 as the display text.
-        Me.remplir_Choix_Donnee(ds, Me.cmb_colonneRecherche, False, , False, False, CType(0, Object))
+        Me.remplir_Choix_Donnee(ds, Me.cmb_colonneRecherche, False, , False, False, 0)
         Me.cmb_colonneRecherche.Value = "*"
 
         ' 400 ms of idle typing before a search runs.

@@ -441,7 +441,7 @@ Friend Class TreeView
                     Next
                 End If
 
-                Dim nomEnfant As String = rows(i)(3).ToString.Trim & espace & Me.separateur_code & desc.ToString.Trim
+                Dim nomEnfant As String = rows(i)(3).ToString.Trim & espace & Me.separateur_code & desc.Trim
 
                 ' creation d'un noeud
                 noeud_courant.Nodes.Add(Me._no_unique, nomEnfant)
@@ -601,7 +601,7 @@ Friend Class TreeView
     Private Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TextBox1.TextChanged
         If Not Me.TextBox1.Text = "" Then
             'rechercher dans toute la table
-            Dim recherche As String = CStr(Me.TextBox1.Text)
+            Dim recherche As String = Me.TextBox1.Text
             Dim colonne As String
             ' The filter is a case-insensitive substring match on the "valeur_retour" and
             ' "description" columns. Top-level rows have neither column, so they are never hidden.
@@ -610,9 +610,9 @@ Friend Class TreeView
                 For Each description As Infragistics.Win.UltraWinGrid.UltraGridRow In valeur_retour.ChildBands(0).Rows
                     For Each relation2 As Infragistics.Win.UltraWinGrid.UltraGridRow In description.ChildBands(0).Rows
                         For i As Integer = 0 To relation2.Cells.Count - 1
-                            colonne = CStr(relation2.Cells.Item(i).Column.Key.ToLower)
+                            colonne = relation2.Cells.Item(i).Column.Key.ToLower
                             If colonne = "valeur_retour" OrElse colonne = "description" Then
-                                If InStr(CStr(relation2.Cells.Item(i).Text), recherche, CompareMethod.Text) <> 0 Then
+                                If InStr(relation2.Cells.Item(i).Text, recherche, CompareMethod.Text) <> 0 Then
                                     relation2.Hidden = False
                                 Else
                                     relation2.Hidden = True
@@ -624,9 +624,9 @@ Friend Class TreeView
                     ' A header stays visible when its code or its description holds the text.
                     description.Hidden = True
                     For i As Integer = 0 To description.Cells.Count - 1
-                        colonne = CStr(description.Cells.Item(i).Column.Key.ToLower)
+                        colonne = description.Cells.Item(i).Column.Key.ToLower
                         If colonne = "valeur_retour" OrElse colonne = "description" Then
-                            If InStr(CStr(description.Cells.Item(i).Text), recherche, CompareMethod.Text) <> 0 Then
+                            If InStr(description.Cells.Item(i).Text, recherche, CompareMethod.Text) <> 0 Then
                                 description.Hidden = False
                             End If
                         End If
@@ -634,9 +634,9 @@ Friend Class TreeView
                 Next
 
                 For i As Integer = 0 To valeur_retour.Cells.Count - 1
-                    colonne = CStr(valeur_retour.Cells.Item(i).Column.Key.ToLower)
+                    colonne = valeur_retour.Cells.Item(i).Column.Key.ToLower
                     If colonne = "valeur_retour" OrElse colonne = "description" Then
-                        If InStr(CStr(valeur_retour.Cells.Item(i).Text), recherche, CompareMethod.Text) <> 0 Then
+                        If InStr(valeur_retour.Cells.Item(i).Text, recherche, CompareMethod.Text) <> 0 Then
                             valeur_retour.Hidden = False
                         Else
                             valeur_retour.Hidden = True

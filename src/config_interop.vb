@@ -217,7 +217,7 @@ Public Class config_interop
 
             Dim sw As StreamWriter
             'Pour écrire dans le fichier :
-            sw = New StreamWriter(System.Windows.Forms.Application.StartupPath.ToString & "\historique_erreur.txt", True, System.Text.Encoding.UTF8) 'True pour ajouter, False écrase le fichier
+            sw = New StreamWriter(System.Windows.Forms.Application.StartupPath & "\historique_erreur.txt", True, System.Text.Encoding.UTF8) 'True pour ajouter, False écrase le fichier
 
             'write a line of text
             Dim res = texte.Split(vbCr)

@@ -45,7 +45,7 @@ Partial Public Class cytevik_web
             sr.Close()
             Return responseString
         Catch ex As Exception
-            Return ex.Message.ToString
+            Return ex.Message
         End Try
 
     End Function
@@ -77,7 +77,7 @@ Partial Public Class cytevik_web
 
         Try
 
-            Dim file As New StreamWriter(Application.StartupPath.ToString & "\historique_erreur.txt", True, System.Text.Encoding.UTF8)
+            Dim file As New StreamWriter(Application.StartupPath & "\historique_erreur.txt", True, System.Text.Encoding.UTF8)
 
             ' Split gets a single Char here, so it splits on the carriage return only. Every piece
             ' after the first still begins with a line feed, which the Replace below removes.
